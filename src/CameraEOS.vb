@@ -94,8 +94,8 @@ Public Class CameraEOS
             ' the session if one of those calls throws.
             m_blnSessionOpen = True
 
-            EDSDK.EdsSetObjectEventHandler(m_ipReference, EDSDKDeclares.EdsObjectEvent.All, m_oehObjectEvent, m_ipReference)
-            EDSDK.EdsSetCameraStateEventHandler(m_ipReference, EDSDKDeclares.EdsStateEvent.All, m_sehStateEvent, m_ipReference)
+            EDSDK.EdsSetObjectEventHandler(m_ipReference, EDSDKDeclares.EdsEventObject.All, m_oehObjectEvent, m_ipReference)
+            EDSDK.EdsSetCameraStateEventHandler(m_ipReference, EDSDKDeclares.EdsEventState.All, m_sehStateEvent, m_ipReference)
 
 
             'Set the storage location to the host computer.
@@ -126,7 +126,7 @@ Public Class CameraEOS
         If m_blnSessionOpen = True Then
 
             EDSDK.EdsSetObjectEventHandler(m_ipReference, EDSDKDeclares.EdsEventObject.DirItemRequestTransfer, Nothing, m_ipReference)
-            EDSDK.EdsSetCameraStateEventHandler(m_ipReference, EDSDKDeclares.EdsStateEvent.All, Nothing, m_ipReference)
+            EDSDK.EdsSetCameraStateEventHandler(m_ipReference, EDSDKDeclares.EdsEventState.All, Nothing, m_ipReference)
             EDSDK.EdsCloseSession(m_ipReference)
             ' This also runs when the Shutdown state event has already closed the session, because
             ' that path clears the flag.
@@ -246,7 +246,7 @@ Public Class CameraEOS
 
         dirItemInfo = EDSDK.EdsGetDirectoryItemInfo(ipDirectoryInfo)
 
-        Using stream As New EDSDKStream(CType(dirItemInfo.size, Integer))
+        Using stream As New EDSDKFileStream(CType(dirItemInfo.size, Integer))
 
             Try
 

@@ -26,6 +26,16 @@ Friend Class EDSDKFileStream : Inherits Stream
       m_ipReference = EDSDK.EdsCreateFileStream(strFileName, fcdDisposition, aAccess)
    End Sub
 
+   ''' <summary>
+   ''' Opens an SDK memory stream of the given size, readable and writable.
+   ''' </summary>
+   Public Sub New(ByVal intBufferSize As Integer)
+      MyBase.New()
+      m_aAccess = EDSDKDeclares.EdsAccess.ReadWrite
+
+      m_ipReference = EDSDK.EdsCreateMemoryStream(CULng(intBufferSize))
+   End Sub
+
    Public Overrides ReadOnly Property CanRead() As Boolean
       Get
             Return (m_aAccess = EDSDKDeclares.EdsAccess.Read) Or (m_aAccess = EDSDKDeclares.EdsAccess.ReadWrite)
