@@ -31,11 +31,9 @@ Public Class clsScale
 
     Public Sub New()
         MyBase.New()
-        ' Errors are swallowed. The pattern is built only here and only after OpenPort succeeds,
-        ' so a failed first open leaves it Nothing and PullTransmission then returns Nothing.
+        ' Errors are swallowed.
         Try
             OpenPort()
-            m_reWeightRegEx = New Regex(Settings.ScaleFormat, RegexOptions.Compiled)
         Catch ex As Exception
         End Try
     End Sub
@@ -53,7 +51,12 @@ Public Class clsScale
 
     End Sub
 
+    ''' <summary>
+    ''' The pattern is built from the current Settings first, so it is there even when the port fails
+    ''' to open, and a reopen picks up a changed format.
+    ''' </summary>
     Private Sub OpenPort()
+        m_reWeightRegEx = New Regex(Settings.ScaleFormat, RegexOptions.Compiled)
         m_spInput = New SerialPort(Settings.ScaleSerialPort, Settings.ScaleBaudRate, Settings.ScaleParity, Settings.ScaleDataBits, Settings.ScaleStopBots)
         m_spInput.DtrEnable = Settings.ScaleEnableDsr
         If Settings.ScaleEnableRts Then
