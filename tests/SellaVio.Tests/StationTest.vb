@@ -43,7 +43,7 @@ Public MustInherit Class StationTest
 
     Protected ReadOnly Property CurrentForm As Form
         Get
-            Return DirectCast(GetType(frmMain).GetField("m_frmCurrentForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MainForm), Form)
+            Return DirectCast(GetType(frmMain).GetField("_m_frmCurrentForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MainForm), Form)
         End Get
     End Property
 
@@ -61,25 +61,32 @@ Public MustInherit Class StationTest
     End Function
 
     ''' <summary>
+    ''' Runs aOpen, which shows a modal form, and calls aInside with that form once it is up.
+    ''' </summary>
+    Protected Shared Sub WhileModal(strFormType As String, aOpen As Action, aInside As Action(Of Form))
+        Using timWatch As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timWatch.Tick,
+                Sub()
+                    For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToList
+                        If frmOpen.GetType.Name.Contains(strFormType) AndAlso frmOpen.Visible Then aInside(frmOpen)
+                    Next
+                End Sub
+            timWatch.Start()
+            aOpen()
+            timWatch.Stop()
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Runs the action, closes the message box it shows and returns the box's caption, or Nothing
     ''' when no box came up.
     ''' </summary>
     Protected Shared Function CloseMessageBox(aAction As Action) As String
         Dim strCaption As String = Nothing
-        Using timWatch As New System.Windows.Forms.Timer With {.Interval = 100}
-            AddHandler timWatch.Tick,
-                Sub()
-                    For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToList
-                        If frmOpen.GetType.Name.Contains("MessageBox") Then
-                            strCaption = frmOpen.Text
-                            frmOpen.Close()
-                        End If
-                    Next
-                End Sub
-            timWatch.Start()
-            aAction()
-            timWatch.Stop()
-        End Using
+        WhileModal("MessageBox", aAction, Sub(frmBox)
+                                              strCaption = frmBox.Text
+                                              frmBox.Close()
+                                          End Sub)
         Return strCaption
     End Function
 
