@@ -10,6 +10,7 @@ done
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 results=tests/SellaVio.Tests/bin/TestResults.xml
 status=0
+rm -f "$results"
 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" \
   tests/SellaVio.Tests/bin/Debug/net48/SellaVio.Tests.dll -parallel none -noshadow -xml "$results" "$@" || status=$?
 if [ -f "$results" ]; then
