@@ -48,6 +48,12 @@ Public Class frmCaptureContainer
         lblStillageRfid.Text = DataStore.StillageRfid
     End Sub
 
+    Private Sub frmCaptureContainer_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' The image window and the scale outlive this screen, so their events must stop reaching it.
+        m_sScale = Nothing
+        m_idImageCapture = Nothing
+    End Sub
+
     Private Sub butCompleteStillage_Click(sender As Object, e As EventArgs) Handles butCompleteStillage.Click
         Try
             ' If completing fails, the operator stays on this screen and the stillage stays open.

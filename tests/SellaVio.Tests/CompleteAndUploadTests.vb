@@ -31,6 +31,31 @@ Public Class CompleteAndUploadTests
     End Sub
 
     <Fact>
+    Public Sub SecondStillageAfterCompleteWeighsAndUploads()
+        StartProgram()
+        For Each strRfid As String In {"STL-A", "STL-B"}
+            Dim frmStart As frmStartStillage = Assert.IsType(Of frmStartStillage)(CurrentForm)
+            frmStart.txtStillageRfid.Text = strRfid
+            frmStart.butStartStillage.PerformClick()
+            If strRfid = "STL-A" Then Assert.IsType(Of frmCaptureContainer)(CurrentForm).butCompleteStillage.PerformClick()
+        Next
+        Dim frmCapture As frmCaptureContainer = Assert.IsType(Of frmCaptureContainer)(CurrentForm)
+
+        Using slLine As New ScaleLine
+            slLine.Connect(WeightScale)
+            slLine.Send(WeightScale, "7.125" & vbCr)
+        End Using
+        Assert.True(WaitFor(Function() frmCapture.lblWeight.Text = "7.125 Kg"))
+        frmCapture.butCapture.PerformClick()
+        Assert.True(WaitFor(Function() frmCapture.butAccept.Visible))
+        frmCapture.butAccept.PerformClick()
+
+        Dim strContainer As String = Directory.GetDirectories(Path.Combine(Settings.UploadImagePath, "STL-B")).Single
+        Assert.Equal(5, Directory.GetFiles(strContainer, "STL-B_*.jpg").Length)
+        Assert.StartsWith("STL-B,", File.ReadAllLines(Path.Combine(Settings.UploadImagePath, "STL-B", "STL-B.csv"))(1))
+    End Sub
+
+    <Fact>
     Public Sub UploadScreenSendsEveryCompletedStillage()
         Dim intFirst As Integer = KeepRecord("STL-A")
         KeepRecord("STL-A")
