@@ -49,6 +49,9 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Me.ClearFormStack()
+        ' The image window's cameras close here, while the EOS SDK still runs; it terminates at
+        ' ApplicationExit, before Main's teardown.
+        modGlobals.ImageCapture.Dispose()
     End Sub
 
     Private Sub Form_TextChanged(sender As Object, e As System.EventArgs)

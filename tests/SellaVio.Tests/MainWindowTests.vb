@@ -54,6 +54,8 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub FileExitEndsTheProcess()
+        Settings.CameraDevice1Port = EOS_CAMERA
+        Settings.SaveSettings()
         Dim psiProgram As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SellaVio.exe") & """") With {.UseShellExecute = False}
 
         Using prcProgram As Process = Process.Start(psiProgram)
