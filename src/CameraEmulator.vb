@@ -57,20 +57,23 @@ Public Class CameraEmulator
         Dim bytaImageData As Byte()
         Using bmpImage As New Bitmap(m_intWidth, m_intHeight, PixelFormat.Format24bppRgb)
 
-            Using gfxImage As Graphics = Graphics.FromImage(bmpImage)
-                gfxImage.Clear(Color.Black)
+            ' Mono's GDI+ crashes on text drawn on several threads at once, so one camera draws at a time.
+            SyncLock GetType(CameraEmulator)
+                Using gfxImage As Graphics = Graphics.FromImage(bmpImage)
+                    gfxImage.Clear(Color.Black)
 
-                Using fntFont As Font = New Font(FontFamily.GenericMonospace, FONT_SIZE)
-                    Dim sizeText As SizeF = gfxImage.MeasureString(m_strName, fntFont, New SizeF(m_intWidth, m_intHeight))
-                    ' Centres the text; for example, a 300-pixel-wide name on 1024 pixels starts
-                    ' at x = 362.
-                    Dim ptText As PointF = New PointF((m_intWidth - sizeText.Width) / 2, (m_intHeight - sizeText.Height) / 2)
-                    Using sbBrushText As SolidBrush = New SolidBrush(Color.White)
-                        gfxImage.DrawString(m_strName, fntFont, sbBrushText, ptText)
+                    Using fntFont As Font = New Font(FontFamily.GenericMonospace, FONT_SIZE)
+                        Dim sizeText As SizeF = gfxImage.MeasureString(m_strName, fntFont, New SizeF(m_intWidth, m_intHeight))
+                        ' Centres the text; for example, a 300-pixel-wide name on 1024 pixels starts
+                        ' at x = 362.
+                        Dim ptText As PointF = New PointF((m_intWidth - sizeText.Width) / 2, (m_intHeight - sizeText.Height) / 2)
+                        Using sbBrushText As SolidBrush = New SolidBrush(Color.White)
+                            gfxImage.DrawString(m_strName, fntFont, sbBrushText, ptText)
+                        End Using
                     End Using
-                End Using
 
-            End Using
+                End Using
+            End SyncLock
 
             Using stmImage As New System.IO.MemoryStream
                 bmpImage.Save(stmImage, ImageFormat.Bmp)
