@@ -112,7 +112,7 @@ Public Class CameraDirectShow
     End Sub
 
     Public Overrides Sub TakePhoto()
-        Dim amvc As IAMVideoControl = CType(m_bfCaptureFilter, IAMVideoControl)
+        Dim amvc As IAMVideoControl = TryCast(m_bfCaptureFilter, IAMVideoControl)
 
         If amvc IsNot Nothing Then
             Dim vcFlags As VideoControlFlags
@@ -120,7 +120,9 @@ Public Class CameraDirectShow
             ' GetCaps reports which modes the still pin supports.
             DsError.ThrowExceptionForHR(amvc.GetCaps(m_pCapturePin, vcFlags))
 
-            If (vcFlags And VideoControlFlags.Trigger) <> 0 Then
+            ' Hardware triggering serves only a separate still pin; the grabber on the capture
+            ' stream needs the software trigger.
+            If (vcFlags And VideoControlFlags.Trigger) <> 0 AndAlso m_pVideoPin IsNot Nothing Then
                 ' Need to set the flag.  
                 DsError.ThrowExceptionForHR(amvc.GetMode(m_pCapturePin, vcFlags))
                 DsError.ThrowExceptionForHR(amvc.SetMode(m_pCapturePin, vcFlags Or VideoControlFlags.Trigger))
@@ -130,6 +132,9 @@ Public Class CameraDirectShow
                 m_ccStill.Trigger()
             End If
 
+        Else
+            ' Without IAMVideoControl there is no hardware trigger.
+            m_ccStill.Trigger()
         End If
 
     End Sub
@@ -248,7 +253,7 @@ Public Class CameraDirectShow
         End If
 
 
-        Dim avcConfig As IAMVideoControl = CType(m_bfCaptureFilter, IAMVideoControl)
+        Dim avcConfig As IAMVideoControl = TryCast(m_bfCaptureFilter, IAMVideoControl)
         If avcConfig IsNot Nothing Then
             Dim vcFlags As VideoControlFlags
 
@@ -409,8 +414,8 @@ Public Class CameraDirectShow
     End Function
 
     ''' <summary>
-    ''' Picks the VideoInfo format with the lowest ImageSize times frame rate, with the same
-    ''' ownership rules as GetBestMediaType.
+    ''' Picks the video pin's VideoInfo format with the lowest ImageSize times frame rate, with the
+    ''' same ownership rules as GetBestMediaType. Formats that report no frame time are skipped.
     ''' </summary>
     Private Function GetSmallestCaptureFormat() As AMMediaType
         Dim nBitCount As Long
@@ -424,11 +429,11 @@ Public Class CameraDirectShow
         Dim mtBestType As AMMediaType = Nothing
         Dim qBestSize As Long = Long.MaxValue
         Dim pInfoPin As New PinInfo()
-        Dim hr As Integer = m_pCapturePin.QueryPinInfo(pInfoPin)
+        Dim hr As Integer = m_pVideoPin.QueryPinInfo(pInfoPin)
         DsError.ThrowExceptionForHR(hr)
 
         If pInfoPin.dir = PinDirection.Output Then
-            hr = m_pCapturePin.EnumMediaTypes(enumMedia)
+            hr = m_pVideoPin.EnumMediaTypes(enumMedia)
             DsError.ThrowExceptionForHR(hr)
 
             Try
@@ -439,7 +444,7 @@ Public Class CameraDirectShow
                         If mtPinType(0).formatSize > 0 AndAlso mtPinType(0).formatType = FormatType.VideoInfo Then
                             'Get the BitmapInfoHeader so we can check the image size.
                             Marshal.PtrToStructure(Of VideoInfoHeader)(mtPinType(0).formatPtr, vhHeader)
-                            If vhHeader.BmiHeader IsNot Nothing Then
+                            If vhHeader.BmiHeader IsNot Nothing AndAlso vhHeader.AvgTimePerFrame > 0 Then
                                 ' Choose the mediatype with the smallest data rate
                                 nBitCount = CLng(vhHeader.BmiHeader.ImageSize * (1000000000.0F / vhHeader.AvgTimePerFrame))
                                 If nBitCount < qBestSize Then
@@ -525,8 +530,9 @@ Public Class CameraDirectShow
         Dim bytaImageData As Byte()
         Using stmImage As New System.IO.MemoryStream
             bmpNew.Save(stmImage, ImageFormat.Bmp)
-            bytaImageData = stmImage.GetBuffer
+            bytaImageData = stmImage.ToArray
         End Using
+        bmpNew.Dispose()
         ' Handlers are called on the streaming thread and must marshal to the UI thread
         ' themselves.
         OnCaptureSuccess(bytaImageData)
