@@ -11,7 +11,7 @@ Namespace EDSDKInternal
     Friend Class EDSDK
 
         ''' <summary>
-        ''' This stays Nothing until the first wrapper call and becomes Nothing again after
+        ''' This stays Nothing until a wrapper call starts the SDK and becomes Nothing again after
         ''' application exit. InitIfRequired and Application_ApplicationExit are the only places
         ''' that assign it.
         ''' </summary>
@@ -35,6 +35,8 @@ Namespace EDSDKInternal
             ' ApplicationExit is a shared event. Removing the handler drops the event's reference
             ' to it and stops shutdown from running a second time if the event is raised again.
             RemoveHandler Application.ApplicationExit, AddressOf Application_ApplicationExit
+            ' Nothing to terminate when the SDK failed to start.
+            If ms_stThread Is Nothing Then Return
             Try
                 ms_stThread.Invoke(Sub() EDSDK.SDK.EdsTerminateSDK())
             Catch ex As Exception
@@ -716,12 +718,19 @@ Namespace EDSDKInternal
         ''' The thread is created before EdsInitializeSDK is called, so initialisation goes through
         ''' the same ms_stThread as every later call. Each public wrapper calls this first, which
         ''' means the SDK starts on whichever call comes first. A non-OK result from initialisation
-        ''' goes through ThrowIfError like any other call.
+        ''' goes through ThrowIfError like any other call, and the thread is let go so that the next
+        ''' call tries again.
         ''' </summary>
         Private Shared Sub InitIfRequired()
             If ms_stThread Is Nothing Then
                 ms_stThread = New STAThread()
-                ms_stThread.Invoke(Sub() EDSDK.ThrowIfError(EDSDK.SDK.EdsInitializeSDK()))
+                Try
+                    ms_stThread.Invoke(Sub() EDSDK.ThrowIfError(EDSDK.SDK.EdsInitializeSDK()))
+                Catch
+                    ms_stThread.Dispose()
+                    ms_stThread = Nothing
+                    Throw
+                End Try
             End If
         End Sub
 

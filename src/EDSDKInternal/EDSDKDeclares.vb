@@ -521,6 +521,7 @@ Friend Module EDSDKDeclares
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
         Public szDeviceDescription As String
         Public DeviceSubType As Integer
+        Public reserved As Integer
     End Structure
 
     Public Structure EdsDirectoryItemInfo
@@ -549,6 +550,7 @@ Friend Module EDSDKDeclares
 
     Public Structure EdsFocusPoint
         Public valid As Integer
+        Public selected As Integer
         Public justFocus As Integer
         Public rect As EdsRect
         Public reserved As Integer

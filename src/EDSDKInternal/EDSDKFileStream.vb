@@ -146,6 +146,8 @@ Friend Class EDSDKFileStream : Inherits Stream
             ' EDSDKlib may already have been released. No problem.
          End Try
       End If
+      ' Close and a later Dispose both come here, and the handle is released only once.
+      m_ipReference = IntPtr.Zero
     End Sub
 
 End Class

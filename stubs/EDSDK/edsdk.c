@@ -45,6 +45,7 @@ typedef struct {
     char szPortName[256];
     char szDeviceDescription[256];
     uint32_t deviceSubType;
+    uint32_t reserved;
 } EdsDeviceInfo;
 
 typedef struct {

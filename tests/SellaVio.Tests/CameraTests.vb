@@ -59,4 +59,11 @@ Public Class CameraTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EosStreamClosedInsideUsingIsReleasedOnce()
+        Using stmPhoto As New EDSDKInternal.EDSDKFileStream(16)
+            stmPhoto.Close()
+        End Using
+    End Sub
+
 End Class
