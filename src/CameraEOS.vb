@@ -125,7 +125,7 @@ Public Class CameraEOS
 
         If m_blnSessionOpen = True Then
 
-            EDSDK.EdsSetObjectEventHandler(m_ipReference, EDSDKDeclares.EdsEventObject.DirItemRequestTransfer, Nothing, m_ipReference)
+            EDSDK.EdsSetObjectEventHandler(m_ipReference, EDSDKDeclares.EdsEventObject.All, Nothing, m_ipReference)
             EDSDK.EdsSetCameraStateEventHandler(m_ipReference, EDSDKDeclares.EdsEventState.All, Nothing, m_ipReference)
             EDSDK.EdsCloseSession(m_ipReference)
             ' This also runs when the Shutdown state event has already closed the session, because
@@ -172,7 +172,7 @@ Public Class CameraEOS
 
                 ' PhotoTaken is queued before the save target and capacity are reset. A non-SDK
                 ' exception during the reset therefore raises both PhotoTaken and CaptureError for
-                ' the same shot. An EDSDKException raises neither event here.
+                ' the same shot. An EDSDKException raises CaptureError only when the download failed.
                 Try
 
                     'Download the image file into a stream that can be converted into an array of bytes.
@@ -196,7 +196,7 @@ Public Class CameraEOS
                     EDSDK.EdsSetCapacity(m_ipReference, capacity)
 
                 Catch eException As EDSDKException
-
+                    If byteImageData Is Nothing Then ThreadPool.QueueUserWorkItem(Sub(state) OnCaptureFail(eException))
                 Catch ex As Exception
                     ThreadPool.QueueUserWorkItem(Sub(state) OnCaptureFail(ex))
                 End Try

@@ -77,7 +77,7 @@ Public Class CameraEmulator
 
             Using stmImage As New System.IO.MemoryStream
                 bmpImage.Save(stmImage, ImageFormat.Bmp)
-                bytaImageData = stmImage.GetBuffer
+                bytaImageData = stmImage.ToArray
             End Using
 
         End Using
