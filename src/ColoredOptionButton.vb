@@ -95,8 +95,11 @@ Public Class ColoredOptionButton : Inherits System.Windows.Forms.Control
                 Me.m_bmpBackBuffer = Nothing
             End If
             ' The old bitmap is disposed before it is replaced, so the buffer always matches the
-            ' client size and the previous image is released.
-            Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            ' client size and the previous image is released. A zero-sized control has no buffer,
+            ' as in the constructor.
+            If Me.ClientSize.Width > 0 AndAlso Me.ClientSize.Height > 0 Then
+                Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            End If
         End SyncLock
         Me.RedrawBackBuffer()
     End Sub

@@ -183,11 +183,11 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
 
         Try
             ' With no open camera, the resulting exception falls into the general Catch and the
-            ' state becomes Errored. An EDSDKException leaves the state at Capturing and raises
-            ' nothing.
+            ' state becomes Errored, as it does for a camera SDK exception.
             Me.m_cCamera.TakePhoto()
         Catch couldBeOfInterest As EDSDKException
-            ' Camera SDK exceptions are not reported.
+            Me.m_cseState = CaptureStateEnum.Errored
+            RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(couldBeOfInterest))
         Catch ex As Exception
             Me.m_cseState = CaptureStateEnum.Errored
             RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(ex))
@@ -209,8 +209,9 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
 #Region " Event Handlers "
     'During the event, set the photo to the BackBuffer and raise the PhotoCaptured event
     Private Sub m_ecCamera_PhotoTaken(sender As Object, e As CameraPhotoTakenEventArgs) Handles m_cCamera.PhotoTaken
-        Using strm As New MemoryStream(e.ImageData)
-            Me.m_bmpCapture = DirectCast(Image.FromStream(strm), Global.System.Drawing.Bitmap)
+        ' A copy, because an image read from a stream needs that stream for as long as it lives.
+        Using strm As New MemoryStream(e.ImageData), imgPhoto As Image = Image.FromStream(strm)
+            Me.m_bmpCapture = New Bitmap(imgPhoto)
         End Using
         Me.RedrawBackBuffer()
         ' The display is updated first, then Complete is raised, then PhotoCaptured, so
@@ -233,7 +234,10 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
                 Me.m_bmpBackBuffer.Dispose()
                 Me.m_bmpBackBuffer = Nothing
             End If
-            Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            ' A zero-sized control has no back buffer, as in the constructor.
+            If Me.ClientSize.Width > 0 AndAlso Me.ClientSize.Height > 0 Then
+                Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            End If
         End SyncLock
         Me.RedrawBackBuffer()
     End Sub
@@ -247,7 +251,11 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
         ' painting.
         SyncLock Me
             If Not Me.m_cCamera Is Nothing Then
-                Me.m_cCamera.CloseDevice()
+                Try
+                    Me.m_cCamera.CloseDevice()
+                Catch ex As Exception
+                    ' swallow exception during close, so the camera and the buffer are still released
+                End Try
                 Me.m_cCamera.Dispose()
                 Me.m_cCamera = Nothing
             End If

@@ -67,7 +67,10 @@ Public Class PhotoCaptureStatus : Inherits System.Windows.Forms.Control
                 Me.m_bmpBackBuffer.Dispose()
                 Me.m_bmpBackBuffer = Nothing
             End If
-            Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            ' A zero-sized control has no back buffer, as in the constructor.
+            If Me.ClientSize.Width > 0 AndAlso Me.ClientSize.Height > 0 Then
+                Me.m_bmpBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            End If
         End SyncLock
         Me.RedrawBackBuffer()
     End Sub

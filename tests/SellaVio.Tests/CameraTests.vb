@@ -60,10 +60,38 @@ Public Class CameraTests
     End Sub
 
     <Fact>
+    Public Sub PhotoCaptureReportsEosCameraWhoseSessionClosed()
+        Using pceCapture As New PhotoCapture With {.Size = New Size(160, 120)}
+            Dim cEos As Camera = Camera.GetCameraList().First(Function(c) c.DeviceName.StartsWith("EOS"))
+            pceCapture.OpenCamera(cEos)
+            Dim eError As Exception = Nothing
+            AddHandler pceCapture.CaptureStateChanged, Sub(sender, e) eError = e.Exception
+            ' As the camera's Shutdown event does.
+            cEos.CloseDevice()
+
+            pceCapture.TakePhoto()
+
+            Assert.Equal(PhotoCapture.CaptureStateEnum.Errored, pceCapture.CaptureState)
+            Assert.IsType(Of EDSDKException)(eError)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EosStreamClosedInsideUsingIsReleasedOnce()
         Using stmPhoto As New EDSDKInternal.EDSDKFileStream(16)
             stmPhoto.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ControlsResizedToNothingKeepWorking()
+        For Each ctlControl As Control In {New PhotoCapture, New PhotoCaptureStatus, New ColoredOptionButton}
+            Using ctlControl
+                ctlControl.Size = New Size(120, 0)
+                ctlControl.Size = New Size(120, 90)
+                ctlControl.Text = "Bucket"
+            End Using
+        Next
     End Sub
 
 End Class
