@@ -122,12 +122,12 @@ Public Class clsScale
 
     ''' <summary>
     ''' Only text containing "." counts as a weight. For example, " 12.50 " gives 12.50 and True,
-    ''' while "12" gives False and no event. Dotted text that is not a number throws. Parse uses the
-    ''' current culture.
+    ''' while "12" gives False and no event. Dotted text that is not a number throws. Parse reads the
+    ''' dot as the decimal point whatever the current culture.
     ''' </summary>
     Private Function DecodeWeight(strWeight As String, ByRef decWeight As Decimal) As Boolean
         If strWeight.Contains(".") Then
-            decWeight = Decimal.Parse(strWeight.Trim())
+            decWeight = Decimal.Parse(strWeight.Trim(), Globalization.CultureInfo.InvariantCulture)
             Return True
         End If
         Return False

@@ -101,7 +101,7 @@ Public Class clsSettings
 		If fiSettings.Exists Then
 			Dim xSerializer As XmlSerializer
 			Dim xSettings As clsSettings
-			Using fsStream As New FileStream(fiSettings.FullName, FileMode.Open)
+			Using fsStream As New FileStream(fiSettings.FullName, FileMode.Open, FileAccess.Read)
 				xSerializer = New XmlSerializer(GetType(clsSettings))
 				xSettings = DirectCast(xSerializer.Deserialize(fsStream), clsSettings)
 				fsStream.Close()

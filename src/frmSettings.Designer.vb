@@ -214,7 +214,7 @@ Partial Class frmSettings
         Me.cmbScaneBaudRate.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmbScaneBaudRate.FormattingEnabled = True
-        Me.cmbScaneBaudRate.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbScaneBaudRate.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbScaneBaudRate.Location = New System.Drawing.Point(88, 33)
         Me.cmbScaneBaudRate.Name = "cmbScaneBaudRate"
         Me.cmbScaneBaudRate.Size = New System.Drawing.Size(597, 21)

@@ -137,8 +137,8 @@ Public Class frmUpload
                 ' restart at 0 for each stillage.
                 usStatus.UploadContainerTotal = dtbContainers.Rows.Count
                 usStatus.UploadContainerCount = 0
-                ' Every report passes this same UploadStatus instance, so the UI reads the counts
-                ' it holds when the event runs.
+                ' UploadStatus is a structure, so every report passes a copy of the counts as they
+                ' are when it is made.
                 m_bwUploadWorker.ReportProgress(0, usStatus)
 
                 ' Step through each container.
@@ -250,8 +250,8 @@ Public Class frmUpload
 
     End Sub
 
-    ' Create a class to represent the current status of the upload.
-    Private Class UploadStatus
+    ' Create a structure to represent the current status of the upload.
+    Private Structure UploadStatus
 
         Public UploadStillageCount As Integer
         Public UploadStillageTotal As Integer
@@ -259,7 +259,7 @@ Public Class frmUpload
         Public UploadContainerCount As Integer
         Public UploadContainerTotal As Integer
 
-    End Class
+    End Structure
 
 #End Region
 

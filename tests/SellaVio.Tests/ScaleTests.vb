@@ -27,6 +27,19 @@ Public Class ScaleTests
     End Sub
 
     <Fact>
+    Public Sub DottedReadingUnderCommaDecimalCulture()
+        Dim ciBefore As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            m_slLine.Send(WeightScale, "12.500" & vbCr)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciBefore
+        End Try
+
+        Assert.Equal({12.5D}, m_lstWeights)
+    End Sub
+
+    <Fact>
     Public Sub TextWithoutDotGivesNoEvent()
         Settings.ScaleFormat = "(\d+\.?\d*)\r"
         WeightScale.Reopen()

@@ -17,6 +17,17 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub SettingsLoadWhileAnotherReaderHoldsTheFiles()
+        Settings.UploadImageQuality = 42
+        Settings.SaveSettings()
+
+        Using fsMain As New FileStream(clsSettings.SettingsFile, FileMode.Open, FileAccess.Read, FileShare.Read),
+              fsBackup As New FileStream(clsSettings.SettingsBackupFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Assert.Equal(42, clsSettings.LoadSettings().UploadImageQuality)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnreadableFileFallsBackToBackupThenDefaults()
         Settings.UploadImageQuality = 42
         Settings.SaveSettings()
