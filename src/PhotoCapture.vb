@@ -140,10 +140,10 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
     ''' A Nothing argument is ignored. A failed open clears the field before rethrowing, so
     ''' DeviceOpen stays False.
     ''' </summary>
-    Public Sub OpenCamera(ByVal ecCamera As Camera)
-        If Not ecCamera Is Nothing Then
+    Public Sub OpenCamera(ByVal cCamera As Camera)
+        If Not cCamera Is Nothing Then
             Try
-                Me.m_cCamera = ecCamera
+                Me.m_cCamera = cCamera
                 Me.m_cCamera.OpenDevice()
             Catch ex As Exception
                 Me.m_cCamera = Nothing
@@ -185,9 +185,9 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
             ' With no open camera, the resulting exception falls into the general Catch and the
             ' state becomes Errored, as it does for a camera SDK exception.
             Me.m_cCamera.TakePhoto()
-        Catch couldBeOfInterest As EDSDKException
+        Catch eException As EDSDKException
             Me.m_cseState = CaptureStateEnum.Errored
-            RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(couldBeOfInterest))
+            RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(eException))
         Catch ex As Exception
             Me.m_cseState = CaptureStateEnum.Errored
             RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(ex))
@@ -208,7 +208,7 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
 
 #Region " Event Handlers "
     'During the event, set the photo to the BackBuffer and raise the PhotoCaptured event
-    Private Sub m_ecCamera_PhotoTaken(sender As Object, e As CameraPhotoTakenEventArgs) Handles m_cCamera.PhotoTaken
+    Private Sub m_cCamera_PhotoTaken(sender As Object, e As CameraPhotoTakenEventArgs) Handles m_cCamera.PhotoTaken
         ' A copy, because an image read from a stream needs that stream for as long as it lives.
         Using strm As New MemoryStream(e.ImageData), imgPhoto As Image = Image.FromStream(strm)
             Me.m_bmpCapture = New Bitmap(imgPhoto)
@@ -222,13 +222,13 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
     End Sub
 
     'If a capture error occurs, set the state accordingly and notify the client
-    Private Sub m_ecCamera_CaptureError(sender As Object, e As CameraCaptureErrorEventArgs) Handles m_cCamera.CaptureError
+    Private Sub m_cCamera_CaptureError(sender As Object, e As CameraCaptureErrorEventArgs) Handles m_cCamera.CaptureError
         Me.m_cseState = CaptureStateEnum.Errored
         RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(e.Exception))
     End Sub
 
     ' Size the back buffer to match the current size
-    Private Sub PhotoCaptureEOS_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub PhotoCapture_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         SyncLock Me
             If Not Me.m_bmpBackBuffer Is Nothing Then
                 Me.m_bmpBackBuffer.Dispose()

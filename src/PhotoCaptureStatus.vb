@@ -75,7 +75,7 @@ Public Class PhotoCaptureStatus : Inherits System.Windows.Forms.Control
         Me.RedrawBackBuffer()
     End Sub
 
-    'Update the state of the control based on the state of the PhotoCaptureEOS control.
+    'Update the state of the control based on the state of the PhotoCapture control.
     Private Sub m_pceCaptureControl_CaptureStateChanged(ByVal sender As Object, ByVal e As PhotoCapture.CaptureStateChangedEventArgs) Handles m_pceCaptureControl.CaptureStateChanged
         ' The state is written under the same lock that RedrawBackBuffer holds while reading it.
         SyncLock Me
