@@ -23,7 +23,7 @@ Partial Class frmCaptureContainer
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.butCompleteStillage = New System.Windows.Forms.Button()
-        Me.lblStillageRfidLAbel = New System.Windows.Forms.Label()
+        Me.lblStillageRfidLabel = New System.Windows.Forms.Label()
         Me.lblStillageRfid = New System.Windows.Forms.Label()
         Me.gbContainerType = New System.Windows.Forms.GroupBox()
         Me.tlpContainerType = New System.Windows.Forms.TableLayoutPanel()
@@ -74,16 +74,16 @@ Partial Class frmCaptureContainer
         Me.butCompleteStillage.Text = "Complete Stillage"
         Me.butCompleteStillage.UseVisualStyleBackColor = False
         '
-        'lblStillageRfidLAbel
+        'lblStillageRfidLabel
         '
-        Me.lblStillageRfidLAbel.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lblStillageRfidLAbel.Font = New System.Drawing.Font("Microsoft Sans Serif", 27.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblStillageRfidLAbel.Location = New System.Drawing.Point(203, 0)
-        Me.lblStillageRfidLAbel.Name = "lblStillageRfidLAbel"
-        Me.lblStillageRfidLAbel.Size = New System.Drawing.Size(780, 50)
-        Me.lblStillageRfidLAbel.TabIndex = 1
-        Me.lblStillageRfidLAbel.Text = "Stillage RFID: "
-        Me.lblStillageRfidLAbel.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.lblStillageRfidLabel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lblStillageRfidLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 27.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblStillageRfidLabel.Location = New System.Drawing.Point(203, 0)
+        Me.lblStillageRfidLabel.Name = "lblStillageRfidLabel"
+        Me.lblStillageRfidLabel.Size = New System.Drawing.Size(780, 50)
+        Me.lblStillageRfidLabel.TabIndex = 1
+        Me.lblStillageRfidLabel.Text = "Stillage RFID: "
+        Me.lblStillageRfidLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
         'lblStillageRfid
         '
@@ -304,7 +304,7 @@ Partial Class frmCaptureContainer
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 200.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.lblStillageRfid, 1, 1)
-        Me.TableLayoutPanel1.Controls.Add(Me.lblStillageRfidLAbel, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.lblStillageRfidLabel, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.butCompleteStillage, 2, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.lblWeightLabel, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.lblWeight, 0, 1)
@@ -411,7 +411,7 @@ Partial Class frmCaptureContainer
         Me.Controls.Add(Me.TableLayoutPanel1)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.Name = "frmStartContainer"
+        Me.Name = "frmCaptureContainer"
         Me.ShowInTaskbar = False
         Me.Text = "New Stillage"
         Me.gbContainerType.ResumeLayout(False)
@@ -427,7 +427,7 @@ Partial Class frmCaptureContainer
 
     End Sub
     Friend WithEvents butCompleteStillage As System.Windows.Forms.Button
-    Friend WithEvents lblStillageRfidLAbel As System.Windows.Forms.Label
+    Friend WithEvents lblStillageRfidLabel As System.Windows.Forms.Label
     Friend WithEvents lblStillageRfid As System.Windows.Forms.Label
     Friend WithEvents gbContainerType As System.Windows.Forms.GroupBox
     Friend WithEvents gbMarkings As System.Windows.Forms.GroupBox

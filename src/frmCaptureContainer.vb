@@ -38,7 +38,7 @@ Public Class frmCaptureContainer
     Private m_blnCaptureMarkings As Boolean
     Private m_strCaptureCondition As String
 
-    Private Sub frmStartContainer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmCaptureContainer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         m_sScale = WeightScale
         ' Shows the last known reading before the first scale event arrives.
         WeightReceived(m_sScale.LastWeight)

@@ -217,7 +217,7 @@ Public Class frmImageDisplay
     ''' when such a screen was found. Otherwise the form stays a normal sizable window.
     ''' </summary>
     Private Sub frmImageDisplay_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim blnHasPrimary As Boolean
+        Dim blnHasSecondary As Boolean
         For Each scrDisplay As Screen In Screen.AllScreens
             If Not scrDisplay.Primary Then
                 ShowIcon = False
@@ -230,11 +230,11 @@ Public Class frmImageDisplay
                 TopMost = True
                 Location = scrDisplay.Bounds.Location
                 ClientSize = scrDisplay.Bounds.Size
-                blnHasPrimary = True
+                blnHasSecondary = True
                 Exit For
             End If
         Next
-        If Not blnHasPrimary Then
+        If Not blnHasSecondary Then
             WindowState = Windows.Forms.FormWindowState.Normal
             FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
         End If

@@ -7,9 +7,9 @@ Public Class frmMain
         Dim bFullScreen As Boolean
         ' Only the primary screen is used. If none reports Primary, the window falls back to a
         ' sizable normal window.
-        For Each p_Screen In Screen.AllScreens
+        For Each scrDisplay In Screen.AllScreens
             ' Use primary screen
-            If p_Screen.Primary Then
+            If scrDisplay.Primary Then
                 ' Do fullscreen
                 Me.ShowIcon = False
                 Me.MaximizeBox = False
@@ -19,10 +19,10 @@ Public Class frmMain
                 Me.StartPosition = FormStartPosition.Manual
                 Me.ShowInTaskbar = True
                 Me.TopMost = True
-                Me.Location = p_Screen.Bounds.Location
+                Me.Location = scrDisplay.Bounds.Location
                 ' The client area covers the whole screen bounds, and TopMost keeps other windows
                 ' behind it.
-                Me.ClientSize = p_Screen.Bounds.Size
+                Me.ClientSize = scrDisplay.Bounds.Size
                 bFullScreen = True
                 Exit For
             End If

@@ -34,7 +34,7 @@ Partial Class frmSettings
         Me.lblScaleParityLabel = New System.Windows.Forms.Label()
         Me.cmbScaleParity = New System.Windows.Forms.ComboBox()
         Me.lblScaleBaudRateLabel = New System.Windows.Forms.Label()
-        Me.cmbScaneBaudRate = New System.Windows.Forms.ComboBox()
+        Me.cmbScaleBaudRate = New System.Windows.Forms.ComboBox()
         Me.lblScaleSerialPortLabel = New System.Windows.Forms.Label()
         Me.cmbScaleSerialPort = New System.Windows.Forms.ComboBox()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
@@ -96,7 +96,7 @@ Partial Class frmSettings
         Me.TabPage2.Controls.Add(Me.lblScaleParityLabel)
         Me.TabPage2.Controls.Add(Me.cmbScaleParity)
         Me.TabPage2.Controls.Add(Me.lblScaleBaudRateLabel)
-        Me.TabPage2.Controls.Add(Me.cmbScaneBaudRate)
+        Me.TabPage2.Controls.Add(Me.cmbScaleBaudRate)
         Me.TabPage2.Controls.Add(Me.lblScaleSerialPortLabel)
         Me.TabPage2.Controls.Add(Me.cmbScaleSerialPort)
         Me.TabPage2.Location = New System.Drawing.Point(4, 22)
@@ -209,16 +209,16 @@ Partial Class frmSettings
         Me.lblScaleBaudRateLabel.TabIndex = 2
         Me.lblScaleBaudRateLabel.Text = "BAUD Rate:"
         '
-        'cmbScaneBaudRate
+        'cmbScaleBaudRate
         '
-        Me.cmbScaneBaudRate.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.cmbScaleBaudRate.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.cmbScaneBaudRate.FormattingEnabled = True
-        Me.cmbScaneBaudRate.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
-        Me.cmbScaneBaudRate.Location = New System.Drawing.Point(88, 33)
-        Me.cmbScaneBaudRate.Name = "cmbScaneBaudRate"
-        Me.cmbScaneBaudRate.Size = New System.Drawing.Size(597, 21)
-        Me.cmbScaneBaudRate.TabIndex = 3
+        Me.cmbScaleBaudRate.FormattingEnabled = True
+        Me.cmbScaleBaudRate.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbScaleBaudRate.Location = New System.Drawing.Point(88, 33)
+        Me.cmbScaleBaudRate.Name = "cmbScaleBaudRate"
+        Me.cmbScaleBaudRate.Size = New System.Drawing.Size(597, 21)
+        Me.cmbScaleBaudRate.TabIndex = 3
         '
         'lblScaleSerialPortLabel
         '
@@ -526,7 +526,7 @@ Partial Class frmSettings
     Friend WithEvents lblScaleParityLabel As System.Windows.Forms.Label
     Friend WithEvents cmbScaleParity As System.Windows.Forms.ComboBox
     Friend WithEvents lblScaleBaudRateLabel As System.Windows.Forms.Label
-    Friend WithEvents cmbScaneBaudRate As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbScaleBaudRate As System.Windows.Forms.ComboBox
     Friend WithEvents lblScaleSerialPortLabel As System.Windows.Forms.Label
     Friend WithEvents cmbScaleSerialPort As System.Windows.Forms.ComboBox
     Friend WithEvents cmbCameraSide1 As System.Windows.Forms.ComboBox

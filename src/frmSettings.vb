@@ -37,10 +37,10 @@ Public Class frmSettings
         Using mySTAThread As New STAThread
             selectedPath = mySTAThread.Invoke(Of String)(
              Function()
-                 Using ofd As New System.Windows.Forms.FolderBrowserDialog
-                     ofd.Description = "Select the folder to save container images to."
-                     If ofd.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                         Return ofd.SelectedPath
+                 Using fbdFolder As New System.Windows.Forms.FolderBrowserDialog
+                     fbdFolder.Description = "Select the folder to save container images to."
+                     If fbdFolder.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                         Return fbdFolder.SelectedPath
                      Else
                          Return Nothing
                      End If
@@ -87,7 +87,7 @@ Public Class frmSettings
 #Region "Settings <-> Form"
     Private Sub LoadScaleSettings()
         cmbScaleSerialPort.Text = Settings.ScaleSerialPort
-        cmbScaneBaudRate.Text = Settings.ScaleBaudRate
+        cmbScaleBaudRate.Text = Settings.ScaleBaudRate
         cmbScaleParity.Text = Settings.ScaleParity.ToString
         cmbScaleDataBits.Text = Settings.ScaleDataBits
         cmbScaleStopBits.Text = Settings.ScaleStopBots.ToString
@@ -118,7 +118,7 @@ Public Class frmSettings
         Settings.ScaleSerialPort = cmbScaleSerialPort.Text
         ' The baud rate box is editable, so typed text that is not a number makes CInt throw
         ' before anything is saved or reopened.
-        Settings.ScaleBaudRate = CInt(cmbScaneBaudRate.Text)
+        Settings.ScaleBaudRate = CInt(cmbScaleBaudRate.Text)
         ' Parsing relies on the item strings matching the enum member names, such as
         ' "OnePointFive" giving StopBits.OnePointFive. Load writes them back with ToString, so the
         ' two sides stay in step.
