@@ -186,38 +186,38 @@ Public Class clsUpload
 		Public Shared Function Create(ByVal strStillageRfid As String,
 		 ByVal drContainer As DataRow, ByVal abytSide1() As Byte, ByVal abytSide2() As Byte,
 		 ByVal abytSide3() As Byte, ByVal abytSide4() As Byte, ByVal abytTop() As Byte)
-			Dim UploadData As New UploadData
+			Dim udData As New UploadData
 
-			UploadData.RFID = strStillageRfid
-			UploadData.BarcodeID = drContainer("ContainerID")
-			UploadData.Weight = drContainer("Weight")
-			UploadData.Username = drContainer("Username")
-			UploadData.DateTime = drContainer("Timestamp")
-			UploadData.ContainerType = drContainer("ContainerType")
-			UploadData.Condition = drContainer("Condition")
-			UploadData.NoMarkings = Not CBool(drContainer("HasMarkings"))
-			UploadData.ImageSide1 = abytSide1
-			UploadData.ImageSide2 = abytSide2
-			UploadData.ImageSide3 = abytSide3
-			UploadData.ImageSide4 = abytSide4
-			UploadData.ImageTop = abytTop
+			udData.RFID = strStillageRfid
+			udData.BarcodeID = drContainer("ContainerID")
+			udData.Weight = drContainer("Weight")
+			udData.Username = drContainer("Username")
+			udData.DateTime = drContainer("Timestamp")
+			udData.ContainerType = drContainer("ContainerType")
+			udData.Condition = drContainer("Condition")
+			udData.NoMarkings = Not CBool(drContainer("HasMarkings"))
+			udData.ImageSide1 = abytSide1
+			udData.ImageSide2 = abytSide2
+			udData.ImageSide3 = abytSide3
+			udData.ImageSide4 = abytSide4
+			udData.ImageTop = abytTop
 
-			Return UploadData
+			Return udData
 		End Function
 
 		Public Shared Function Create(ByVal strStillageRfid As String, ByVal drContainer As DataRow)
-			Dim UploadData As New UploadData
+			Dim udData As New UploadData
 
-			UploadData.RFID = strStillageRfid
-			UploadData.BarcodeID = drContainer("ContainerID")
-			UploadData.Weight = drContainer("Weight")
-			UploadData.Username = drContainer("Username")
-			UploadData.DateTime = drContainer("Timestamp")
-			UploadData.ContainerType = drContainer("ContainerType")
-			UploadData.Condition = drContainer("Condition")
-			UploadData.NoMarkings = Not CBool(drContainer("HasMarkings"))
+			udData.RFID = strStillageRfid
+			udData.BarcodeID = drContainer("ContainerID")
+			udData.Weight = drContainer("Weight")
+			udData.Username = drContainer("Username")
+			udData.DateTime = drContainer("Timestamp")
+			udData.ContainerType = drContainer("ContainerType")
+			udData.Condition = drContainer("Condition")
+			udData.NoMarkings = Not CBool(drContainer("HasMarkings"))
 
-			Return UploadData
+			Return udData
 		End Function
 
 	End Class

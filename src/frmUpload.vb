@@ -89,7 +89,7 @@ Public Class frmUpload
 #Region " Upload worker "
 
     ''' <summary>
-    ''' Upload all Stillages to the server.
+    ''' Upload all completed stillages to the upload folder.
     ''' </summary>
     Private Sub m_bwUploadWorker_DoWork( _
             ByVal sender As System.Object, _
@@ -97,38 +97,38 @@ Public Class frmUpload
             Handles m_bwUploadWorker.DoWork
 
         Dim usStatus As New UploadStatus
-        Dim alngStillageList As List(Of Integer)
-        Dim suUpload As New clsUpload.UploadData
+        Dim lstStillageIDs As List(Of Integer)
+        Dim clsData As New clsUpload.UploadData
         Dim dtbContainers As DataTable
 
         Dim intStillageID As Integer
         Dim drRow As DataRow
-        Dim arrImageMain() As Byte = Nothing
-        Dim arrImageLeft() As Byte = Nothing
-        Dim arrImageRight() As Byte = Nothing
-        Dim arrImageTop() As Byte = Nothing
-        Dim arrImageBottom() As Byte = Nothing
+        Dim abytSide1() As Byte = Nothing
+        Dim abytSide2() As Byte = Nothing
+        Dim abytSide3() As Byte = Nothing
+        Dim abytSide4() As Byte = Nothing
+        Dim abytTop() As Byte = Nothing
 
         ' If cancellation is pending, terminate immediately.
         If m_bwUploadWorker.CancellationPending Then Return
 
         ' Get completed stillages list.
-        alngStillageList = DataStore.GetCompletedStillages
+        lstStillageIDs = DataStore.GetCompletedStillages
 
         ' Set items count.
-        usStatus.UploadStillageTotal = alngStillageList.Count
+        usStatus.UploadStillageTotal = lstStillageIDs.Count
         usStatus.UploadStillageCount = 0
 
-        Using tsService As New clsUpload
+        Using clsUploader As New clsUpload
 
             ' Step through each one.
-            For Each intStillageID In alngStillageList
+            For Each intStillageID In lstStillageIDs
 
                 ' If cancellation is pending, terminate immediately.
                 If m_bwUploadWorker.CancellationPending Then Return
 
                 ' Get RFID.
-                suUpload.RFID = DataStore.GetStillageRfid(intStillageID)
+                clsData.RFID = DataStore.GetStillageRfid(intStillageID)
 
                 ' Get list of containers for this stillage.
                 dtbContainers = DataStore.GetContainersForExport(intStillageID)
@@ -151,20 +151,20 @@ Public Class frmUpload
                     m_bwUploadWorker.ReportProgress(0, usStatus)
 
                     ' Fill container data.
-                    suUpload.SetProperties(drRow)
+                    clsData.SetProperties(drRow)
 
                     ' Get images.
-                    ImageStore.LoadImagesData(CInt(drRow("ContainerID")), arrImageMain, arrImageLeft, arrImageRight, arrImageTop, arrImageBottom)
+                    ImageStore.LoadImagesData(CInt(drRow("ContainerID")), abytSide1, abytSide2, abytSide3, abytSide4, abytTop)
                     ' Upload runs before any local removal, so a container is deleted only after
                     ' Upload returns without throwing. An exception ends DoWork and reaches
                     ' RunWorkerCompleted as e.Error, and the failed container and everything after
                     ' it stay stored.
-                    suUpload.SetImages( _
-                        arrImageMain, arrImageLeft, arrImageRight, arrImageTop, arrImageBottom)
+                    clsData.SetImages( _
+                        abytSide1, abytSide2, abytSide3, abytSide4, abytTop)
 
 
-                    ' Upload to service.
-                    tsService.Upload(suUpload)
+                    ' Upload the record and its images.
+                    clsUploader.Upload(clsData)
 
                     ' Remove container from image data store and containers database.
                     ImageStore.RemoveContainer(CInt(drRow("ContainerID")))
