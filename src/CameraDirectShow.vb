@@ -27,9 +27,9 @@ Public Class CameraDirectShow
     Private m_fgGraph As IFilterGraph2 = Nothing        ' DirectShow Filter Graph
     Private m_mcMediaCtrl As IMediaControl = Nothing    ' DirectShow Media Control
 
-    Private m_bfCaptureFilter As IBaseFilter            ' Camera capture File
-    Private m_sgGrabber As ISampleGrabber               ' SampleGrabber File
-    Private m_bfNullRender As IBaseFilter               ' NullRenderer File
+    Private m_bfCaptureFilter As IBaseFilter            ' Camera capture Filter
+    Private m_sgGrabber As ISampleGrabber               ' SampleGrabber Filter
+    Private m_bfNullRender As IBaseFilter               ' NullRenderer Filter
     Private m_bfNullRender2 As IBaseFilter              ' second NullRenderer
 
     ' Pins
@@ -77,15 +77,14 @@ Public Class CameraDirectShow
 
 
                 ' Stop will close the camera connection
-                Dim hr As Integer = 0
-                hr = m_mcMediaCtrl.Stop()
+                m_mcMediaCtrl.Stop()
                 m_mcMediaCtrl = Nothing
 
 
                 m_bRunning = False
             End If
         Catch ex As Exception
-            ' There is a very good change that you'll get an exception when Stop is called and 
+            ' There is a very good chance that you'll get an exception when Stop is called and 
             ' VMR9 is being used. Just ignore it.
         End Try
 
@@ -225,7 +224,6 @@ Public Class CameraDirectShow
 
     ''' <summary> Set the options on the sample grabber </summary>
     Private Sub Initialize()
-        Dim scConfig As IAMStreamConfig = Nothing
         Dim hr As Integer
         Dim mtPinType As AMMediaType
 
@@ -293,7 +291,7 @@ Public Class CameraDirectShow
         ' A separate still pin only emits stills, so every grabbed sample is wanted. When the
         ' grabber sits on the continuous capture stream, only the first frame after Trigger is
         ' delivered.
-        m_ccStill.RequireTriggerCall = Not (m_pVideoPin IsNot Nothing)
+        m_ccStill.RequireTriggerCall = m_pVideoPin Is Nothing
 
         ' Connect up the Filter Graph
         If m_pVideoPin IsNot Nothing Then
@@ -351,12 +349,12 @@ Public Class CameraDirectShow
     ''' result and must free it.
     ''' </summary>
     Private Function GetBestMediaType() As AMMediaType
-        Dim nBitCount As Long
+        Dim qSize As Long
         Dim mtPinType(0) As AMMediaType
 
         Dim fBestFit As Boolean
         Dim enumMedia As IEnumMediaTypes = Nothing
-        Dim phrHResult As IntPtr
+        Dim ipFetched As IntPtr
 
         Dim vhHeader As VideoInfoHeader = New VideoInfoHeader()
         Dim mtBestType As AMMediaType = Nothing
@@ -369,7 +367,7 @@ Public Class CameraDirectShow
             DsError.ThrowExceptionForHR(hr)
             Try
                 ' Next returns 0 while it fetched a type and a non-zero value at the end.
-                While enumMedia.[Next](1, mtPinType, phrHResult) = 0
+                While enumMedia.[Next](1, mtPinType, ipFetched) = 0
                     ' look thru all the media types in the pin to find the  best one.
                     fBestFit = False
                     Try
@@ -380,11 +378,11 @@ Public Class CameraDirectShow
 
                             Marshal.PtrToStructure(Of VideoInfoHeader)(mtPinType(0).formatPtr, vhHeader)
                             If vhHeader.BmiHeader IsNot Nothing Then
-                                nBitCount = vhHeader.BmiHeader.ImageSize
+                                qSize = vhHeader.BmiHeader.ImageSize
                                 ' Choose the mediatype with the highest byte count
-                                If nBitCount > qBestSize Then
+                                If qSize > qBestSize Then
                                     fBestFit = True
-                                    qBestSize = nBitCount
+                                    qBestSize = qSize
                                 End If
                             End If
                         End If
@@ -418,12 +416,12 @@ Public Class CameraDirectShow
     ''' same ownership rules as GetBestMediaType. Formats that report no frame time are skipped.
     ''' </summary>
     Private Function GetSmallestCaptureFormat() As AMMediaType
-        Dim nBitCount As Long
+        Dim qSize As Long
         Dim mtPinType(0) As AMMediaType
 
         Dim fBestFit As Boolean
         Dim enumMedia As IEnumMediaTypes = Nothing
-        Dim phrHResult As IntPtr
+        Dim ipFetched As IntPtr
 
         Dim vhHeader As VideoInfoHeader = New VideoInfoHeader()
         Dim mtBestType As AMMediaType = Nothing
@@ -437,7 +435,7 @@ Public Class CameraDirectShow
             DsError.ThrowExceptionForHR(hr)
 
             Try
-                While enumMedia.[Next](1, mtPinType, phrHResult) = 0
+                While enumMedia.[Next](1, mtPinType, ipFetched) = 0
                     ' look thru all the media types in the pin to find the smallest one
                     fBestFit = False
                     Try
@@ -446,10 +444,10 @@ Public Class CameraDirectShow
                             Marshal.PtrToStructure(Of VideoInfoHeader)(mtPinType(0).formatPtr, vhHeader)
                             If vhHeader.BmiHeader IsNot Nothing AndAlso vhHeader.AvgTimePerFrame > 0 Then
                                 ' Choose the mediatype with the smallest data rate
-                                nBitCount = CLng(vhHeader.BmiHeader.ImageSize * (1000000000.0F / vhHeader.AvgTimePerFrame))
-                                If nBitCount < qBestSize Then
+                                qSize = CLng(vhHeader.BmiHeader.ImageSize * (1000000000.0F / vhHeader.AvgTimePerFrame))
+                                If qSize < qBestSize Then
                                     fBestFit = True
-                                    qBestSize = nBitCount
+                                    qBestSize = qSize
                                 End If
                             End If
                         End If
@@ -567,11 +565,11 @@ Public Class CameraDirectShow
         ''' <summary> True if a frame is only captured after Trigger has been called. </summary>
         Public Property RequireTriggerCall() As Boolean
             Get
-                Dim nRet As Boolean
+                Dim blnRet As Boolean
                 SyncLock Me
-                    nRet = m_blnRequireTriggerCall
+                    blnRet = m_blnRequireTriggerCall
                 End SyncLock
-                Return nRet
+                Return blnRet
             End Get
             Set
 
