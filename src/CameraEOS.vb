@@ -113,7 +113,7 @@ Public Class CameraEOS
 
 
             'Reset the live view output device.
-            EDSDK.EdsSetPropertyData(m_ipReference, EDSDKDeclares.EdsPropertyID.Evf_OutputDevice, 0, Marshal.SizeOf(Of Int32)(), 0)
+            EDSDK.EdsSetPropertyData(m_ipReference, EDSDKDeclares.EdsPropertyID.Evf_OutputDevice, 0, Marshal.SizeOf(Of Int32)(), CType(EDSDKDeclares.EdsEvfOutputDevice.Off, Int32))
 
         End If
 

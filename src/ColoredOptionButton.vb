@@ -177,7 +177,7 @@ Public Class ColoredOptionButton : Inherits System.Windows.Forms.Control
                         Using b As New SolidBrush(Me.m_cCheckedForeColor)
                             ' Text is inset 1 pixel to stay inside the border, kept on one line,
                             ' and ends in an ellipsis when too long.
-                            g.DrawString(Me.Text, Me.Font, b, New RectangleF(1.0F, 1.0F, CSng(Me.m_bmpBackBuffer.Width - 2), CSng(Me.m_bmpBackBuffer.Height - 2)), strFormat)
+                            g.DrawString(Me.Text, Me.Font, b, New RectangleF(1.0F, 1.0F, Me.m_bmpBackBuffer.Width - 2, Me.m_bmpBackBuffer.Height - 2), strFormat)
                         End Using
                     End Using
                     ' Width - 1 because DrawRectangle includes the right and bottom edges. For
@@ -190,7 +190,7 @@ Public Class ColoredOptionButton : Inherits System.Windows.Forms.Control
                         strFormat.LineAlignment = StringAlignment.Center
                         strFormat.Trimming = StringTrimming.EllipsisCharacter
                         Using b As New SolidBrush(Me.ForeColor)
-                            g.DrawString(Me.Text, Me.Font, b, New RectangleF(1.0F, 1.0F, CSng(Me.m_bmpBackBuffer.Width - 2), CSng(Me.m_bmpBackBuffer.Height - 2)), strFormat)
+                            g.DrawString(Me.Text, Me.Font, b, New RectangleF(1.0F, 1.0F, Me.m_bmpBackBuffer.Width - 2, Me.m_bmpBackBuffer.Height - 2), strFormat)
                         End Using
                     End Using
                     g.DrawRectangle(Pens.Black, New Rectangle(0, 0, Me.m_bmpBackBuffer.Width - 1, Me.m_bmpBackBuffer.Height - 1))

@@ -458,9 +458,9 @@ Namespace EDSDKInternal
             InitIfRequired()
             Return ms_stThread.Invoke(Of EDSDKDeclares.EdsDirectoryItemInfo)(
                 Function()
-                    Dim directionryItemInfo As New EDSDKDeclares.EdsDirectoryItemInfo()
-                    EDSDK.ThrowIfError(EDSDK.SDK.EdsGetDirectoryItemInfo(inDirItemRefs, directionryItemInfo))
-                    Return directionryItemInfo
+                    Dim directoryItemInfo As New EDSDKDeclares.EdsDirectoryItemInfo()
+                    EDSDK.ThrowIfError(EDSDK.SDK.EdsGetDirectoryItemInfo(inDirItemRefs, directoryItemInfo))
+                    Return directoryItemInfo
                 End Function)
         End Function
 

@@ -8,8 +8,7 @@ Friend Module EDSDKDeclares
 
 #Region "Constant Definitions"
     ''' <summary>
-    ''' This equals the 256-character SizeConst on the port, description, file name and volume label
-    ''' fields below. Keep them in step.
+    ''' The character size of the port, description, file name and volume label fields below.
     ''' </summary>
     Public Const EDS_MAX_NAME As Short = 256
     Public Const EDS_TRANSFER_BLOCK_SIZE As Integer = 512
@@ -516,9 +515,9 @@ Friend Module EDSDKDeclares
     End Structure
 
     Public Structure EdsDeviceInfo
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=EDS_MAX_NAME)>
         Public szPortName As String
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=EDS_MAX_NAME)>
         Public szDeviceDescription As String
         Public DeviceSubType As Integer
         Public reserved As Integer
@@ -532,7 +531,7 @@ Friend Module EDSDKDeclares
         Public isFolder As Boolean
         Public groupID As Integer
         Public opt As Integer
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=EDS_MAX_NAME)>
         Public szFileName As String
         Public format As Integer
         Public dateTime As Integer
@@ -641,7 +640,7 @@ Friend Module EDSDKDeclares
         Public access As Integer
         Public maxCapacity As Long
         Public freeSpaceInBytes As Long
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=256)>
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=EDS_MAX_NAME)>
         Public szVolumeLabel As String
     End Structure
 #End Region
