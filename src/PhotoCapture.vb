@@ -182,12 +182,8 @@ Public Class PhotoCapture : Inherits System.Windows.Forms.Control
         RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(Me.m_cseState))
 
         Try
-            ' With no open camera, the resulting exception falls into the general Catch and the
-            ' state becomes Errored, as it does for a camera SDK exception.
+            ' Any failure, a camera SDK exception or no open camera, makes the state Errored.
             Me.m_cCamera.TakePhoto()
-        Catch eException As EDSDKException
-            Me.m_cseState = CaptureStateEnum.Errored
-            RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(eException))
         Catch ex As Exception
             Me.m_cseState = CaptureStateEnum.Errored
             RaiseEvent CaptureStateChanged(Me, New CaptureStateChangedEventArgs(ex))
